@@ -57,17 +57,12 @@ Public Class TableDefs
     Default Public ReadOnly Property Item(ByVal Name As String) As TableDef
         Get
             If Not dati.Tables.Contains(Name) Then Throw New ArgumentException("Item not found in this collection: " & Name)
-            Return New TableDef(dati.Tables(Name))
+            Return New TableDef
         End Get
     End Property
 End Class
 
 Public Class TableDef
-    Friend ReadOnly Tabella As DataTable
-
-    Friend Sub New(ByVal Tabella As DataTable)
-        Me.Tabella = Tabella
-    End Sub
 End Class
 
 Public Class Recordset
