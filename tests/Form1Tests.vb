@@ -89,6 +89,27 @@ Public Class Form1Tests
             "A.01.002.a.1|3|A.01.002|a mano|a mano, in ogni terreno|a mano||0|5|0|0|0",
             "A.01.002.a.1.x|3|A.01.002|a macchina|a macchina|a macchina||0|6|0|0|0"}, righe)
         Assert.True(File.Exists(Path.Combine(cartella, "Lista.CAP")))
+
+        ' A second import cancelled in the open dialog ends there and does not read the first file again.
+        Rispondi("ImportaSIX", "key Return")
+        Clic("Importa Prezzario")
+        Rispondi("Apri - Prezzario SIX", "key Escape")
+        Esci()
+    End Sub
+
+    ' A quotation without a value stops the import at its product; the records before it stay.
+    <Fact>
+    Public Sub Importa_ErroreInUnProdotto_ChiudeIlDatabase()
+        Dim errato = Path.Combine(cartella, "errato.xml")
+        File.WriteAllText(errato, File.ReadAllText(listino).Replace("<prdQuotazione valore=""7.125"" />", "<prdQuotazione />"))
+        Clic("Importa Prezzario")
+        Rispondi("Apri - Prezzario SIX", "type --args 1 """ & errato & """ key Return")
+        Rispondi("Percorso File", "type --args 1 """ & Path.Combine(cartella, "Lista") & """ key Return")
+        Assert.True(programma.WaitForExit(30000))
+
+        Dim db As New DataSet
+        db.ReadXml(Path.Combine(cartella, "Lista.ADB"))
+        Assert.Equal(3, db.Tables("UNITARI").Rows.Count)
     End Sub
 
     <Fact>
