@@ -41,12 +41,11 @@ Partial Public Class Form1
         Dim i As Integer
         Dim valore As Double
         Dim unitaMisura As String
-        Dim percorso As String
         Dim tipodb As Database
         Dim apriricerca As Recordset
         Dim appo As TableDef
 
-        Dim a, b, c, d, f As String
+        Dim codicePadre, Prezzo_db As String
         Dim sicurezza As Double
 
         ' The empty template must sit next to the executable.
@@ -59,20 +58,17 @@ Partial Public Class Form1
 
         If Me.SaveFileDialog1.ShowDialog <> DialogResult.Cancel Then
 
-            c = Me.SaveFileDialog1.FileName
+            Percorso_db = Me.SaveFileDialog1.FileName
 
             ' The chosen path always receives a fresh copy of the template before any record is
             ' added.
-            FileCopy(Vuoto, c)
+            FileCopy(Vuoto, Percorso_db)
 
             ' The companion file swaps the last three characters of the chosen name, e.g.
             ' "Lista.ADB" becomes "Lista.CAP".
-            FileCopy(System.Windows.Forms.Application.StartupPath.ToString + "\" + "Vuoto.cap", c.Substring(0, c.Length - 3) + "CAP")
+            FileCopy(System.Windows.Forms.Application.StartupPath.ToString + "\" + "Vuoto.cap", Percorso_db.Substring(0, Percorso_db.Length - 3) + "CAP")
 
-            f = c
-
-            ' f holds the database path only until here; the loop reuses it for the price text.
-            tipodb = DAODBEngine_definst.OpenDatabase(f)
+            tipodb = DAODBEngine_definst.OpenDatabase(Percorso_db)
 
             Try
                 appo = tipodb.TableDefs.Item("UNITARI")
@@ -82,7 +78,6 @@ Partial Public Class Form1
                 ' Value stops advancing once it equals this Maximum, so it never passes it.
                 Me.ProgressBar1.Maximum = ds.Tables("Prodotto").Rows.Count - 1
 
-                Dim ix As Integer
                 Dim h, w As Integer
 
 
@@ -169,14 +164,14 @@ Partial Public Class Form1
 
                         Case 2
                             apriricerca.Fields("numele").Value = ds.Tables("Prodotto").Rows(i).Item("prdId")
-                            d = ds.Tables("Prodotto").Rows(i).Item("prdId")
+                            codicePadre = ds.Tables("Prodotto").Rows(i).Item("prdId")
 
                             apriricerca.Fields("descris1").Value = Mid(breve, 1, 200)
                             apriricerca.Fields("descric1").Value = breve
                             apriricerca.Fields("descriu1").Value = Mid(breve, 1, 40)
 
                         Case 3
-                            apriricerca.Fields("numele").Value = d
+                            apriricerca.Fields("numele").Value = codicePadre
 
                             apriricerca.Fields("descris1").Value = Mid(breve, 1, 200)
                             ' At three dots the long text joins the short and the extended text with a
@@ -185,7 +180,7 @@ Partial Public Class Form1
                             apriricerca.Fields("descriu1").Value = Mid(breve, 1, 40)
 
                         Case Is >= 4
-                            apriricerca.Fields("numele").Value = d
+                            apriricerca.Fields("numele").Value = codicePadre
 
                             apriricerca.Fields("descris1").Value = breve
                             ' Deeper rows use the extended text only when it has at least 5
@@ -226,21 +221,21 @@ Partial Public Class Form1
                     apriricerca.Fields("misura").Value = Microsoft.VisualBasic.Left(unitaMisura, 5)
 
                     Dim J As Integer
-                    f = ""
+                    Prezzo_db = ""
 
                     ' Periods become commas, so "12.50" is written as "12,50".
                     For J = 1 To Len(prezzo)
                         If Mid(prezzo, J, 1) = "." Then
-                            f = f + ","
+                            Prezzo_db = Prezzo_db + ","
                         Else
-                            f = f + Mid(prezzo, J, 1)
+                            Prezzo_db = Prezzo_db + Mid(prezzo, J, 1)
                         End If
                     Next
 
-                    If f = "" Then f = CStr(0)
+                    If Prezzo_db = "" Then Prezzo_db = CStr(0)
 
                     apriricerca.Fields("posi").Value = Elemento_db
-                    apriricerca.Fields("prezzo1").Value = f
+                    apriricerca.Fields("prezzo1").Value = Prezzo_db
 
                     apriricerca.Fields("494perce").Value = sicurezza
                     apriricerca.Fields("decimali").Value = Dec_db
@@ -249,7 +244,7 @@ Partial Public Class Form1
                     ' Commits the new record before the next AddNew.
                     apriricerca.Update(UpdateTypeEnum.dbUpdateRegular, False)
 
-                    f = ""
+                    Prezzo_db = ""
 
                     If Me.ProgressBar1.Value <> ds.Tables("Prodotto").Rows.Count - 1 Then
                         Me.ProgressBar1.Value = Me.ProgressBar1.Value + 1
