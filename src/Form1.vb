@@ -49,7 +49,7 @@ Partial Public Class Form1
         Dim sicurezza As Double
 
         ' The empty template must sit next to the executable.
-        Dim Vuoto As String = System.Windows.Forms.Application.StartupPath.ToString + "\" + "Vuoto.adb"
+        Dim Vuoto As String = System.Windows.Forms.Application.StartupPath + "\" + "Vuoto.adb"
 
         Me.SaveFileDialog1.DefaultExt = "ADB"
         Me.SaveFileDialog1.AddExtension = True
@@ -66,7 +66,7 @@ Partial Public Class Form1
 
             ' The companion file swaps the last three characters of the chosen name, e.g.
             ' "Lista.ADB" becomes "Lista.CAP".
-            FileCopy(System.Windows.Forms.Application.StartupPath.ToString + "\" + "Vuoto.cap", Percorso_db.Substring(0, Percorso_db.Length - 3) + "CAP")
+            FileCopy(System.Windows.Forms.Application.StartupPath + "\" + "Vuoto.cap", Percorso_db.Substring(0, Percorso_db.Length - 3) + "CAP")
 
             tipodb = DAODBEngine_definst.OpenDatabase(Percorso_db)
 
@@ -91,14 +91,13 @@ Partial Public Class Form1
                     codice = ds.Tables("Prodotto").Rows(i).Item("prdId")
 
                     Dim capitoli
-                    capitoli = 0
                     ' Number of dots in the code: "A.01.002" gives 2, a code without dots gives 0.
                     capitoli = Microsoft.VisualBasic.Split(codice, ".").GetUpperBound(0)
 
                     apriricerca.AddNew()
                     apriricerca.Fields("codice").Value = ds.Tables("Prodotto").Rows(i).Item("prdId")
 
-                    apriricerca.Fields("gruppo").Value = ("3")
+                    apriricerca.Fields("gruppo").Value = "3"
 
                     If ds.Tables("Prodotto").Rows(i).Item("unitaDiMisuraId") IsNot DBNull.Value Then
                         unitaMisura = ""
@@ -185,7 +184,7 @@ Partial Public Class Form1
                             apriricerca.Fields("descris1").Value = breve
                             ' Deeper rows use the extended text only when it has at least 5
                             ' characters.
-                            If estesa = "" Or estesa.ToString.Length < 5 Then
+                            If estesa = "" Or estesa.Length < 5 Then
                                 apriricerca.Fields("descric1").Value = breve
                             Else
                                 apriricerca.Fields("descric1").Value = estesa
@@ -197,7 +196,7 @@ Partial Public Class Form1
                     Dim prezzo As String
 
                     ' Stays "0" when no quotation matches; with several matches, the last wins.
-                    prezzo = CStr(0)
+                    prezzo = "0"
 
                     For w = 0 To ds1.Tables("prdQuotazione").Rows.Count - 1
                         If ds1.Tables("prdQuotazione").Rows(w).Item("prodotto_id") = ds.Tables("Prodotto").Rows(i).Item("prodotto_Id") Then
@@ -232,7 +231,7 @@ Partial Public Class Form1
                         End If
                     Next
 
-                    If Prezzo_db = "" Then Prezzo_db = CStr(0)
+                    If Prezzo_db = "" Then Prezzo_db = "0"
 
                     apriricerca.Fields("posi").Value = Elemento_db
                     apriricerca.Fields("prezzo1").Value = Prezzo_db
